@@ -371,9 +371,9 @@ Public Class frmEditValue
 
     Private Sub frmEditValue_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         With Me.txtMain
-            ' A negative length selects the whole text backwards from its end, which leaves the
-            ' caret at the start. On an empty box this selects nothing.
-            .Select(.TextLength, -.TextLength)
+            ' Selects the whole text, so typing replaces it. Mono refuses the negative length
+            ' that would select it backwards from its end. On an empty box this selects nothing.
+            .Select(0, .TextLength)
         End With
     End Sub
 

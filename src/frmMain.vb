@@ -20,6 +20,19 @@ Public Class frmMain
 
 #Region "Constructors"
     ''' <summary>
+    ''' The root node is the key opened at \REGISTRY; every error is logged to a file in the temp
+    ''' folder.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        MakeDoubleBuffered(Me)
+
+        DebugFile = New Global.System.IO.StreamWriter(New Global.System.IO.FileStream(Global.System.IO.Path.Combine(Global.System.IO.Path.GetTempPath(), "NtRegistryEditor.log"), Global.System.IO.FileMode.Append, Global.System.IO.FileAccess.Write, Global.System.IO.FileShare.ReadWrite)) With {.AutoFlush = True}
+        UPDATE_INTERVAL = TimeSpan.FromMilliseconds(250)
+        allRegistry = New NtRegistryKeyTreeNode(NtRegistryKey.OpenKey("\REGISTRY", KeyAccessMask.MaximumAllowed, AllowedObjectAttributes.CaseInsensitive))
+    End Sub
+
+    ''' <summary>
     ''' DoubleBuffered is protected, so it is set by reflection with NonPublic binding. The method
     ''' recurses so every nested control is covered, and controls without a writable property are
     ''' skipped.
@@ -1082,6 +1095,7 @@ Public Class frmMain
             If updateToolTip Then SetToolTipText()
 
             AddHandler Key.NameChanged, AddressOf Key_NameChanged
+            AddHandler Key.Handle.HandleReleased, AddressOf Key_Handle_HandleReleased
         End Sub
 
         Public Property Key() As NtRegistryKey
