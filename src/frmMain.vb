@@ -298,6 +298,9 @@ Public Class frmMain
         Dim node As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
 
         If node IsNot Nothing Then
+            ' The existing subkeys are loaded first, so the Expand below does not rebuild the
+            ' children and drop the new node.
+            PopulateChildKeyNodes(node)
             Dim keyNameIndex As UInteger = 1
 
             ' Picks the first unused index. Example: if "New Key #1" and "New Key #2" exist, the
@@ -356,6 +359,9 @@ Public Class frmMain
         Dim node As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
 
         If node IsNot Nothing Then
+            ' The existing subkeys are loaded first, so the Expand below does not rebuild the
+            ' children and drop the new node.
+            PopulateChildKeyNodes(node)
             Dim keyNameIndex As UInteger = 1
 
             Do While node.Key.SubKeys.Exists(String.Format(newKeyNameFormat, keyNameIndex))
@@ -469,6 +475,7 @@ Public Class frmMain
                     ' the original value in place.
                     node.Key.Values.Item(e.Label) = node.Key.Values.Item(lvValues.Items.Item(e.Item).Name)
                     node.Key.Values.Remove(lvValues.Items.Item(e.Item).Name)
+                    lvValues.Items.Item(e.Item).Name = e.Label
                 Else
                     e.CancelEdit = True
                 End If
@@ -588,6 +595,11 @@ Public Class frmMain
 
     Private Sub tsmiValueDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiValueDelete.Click
         DeleteSelectedValues(True)
+
+        ' DeleteSelectedValues does not refill the list, so it is repopulated here, as on the
+        ' Delete key.
+        Dim keyNode As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
+        If keyNode IsNot Nothing Then PopulateValues(keyNode)
 
     End Sub
 
