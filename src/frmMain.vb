@@ -752,9 +752,10 @@ Public Class frmMain
         Dim currentNode As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
 
         If currentNode IsNot Nothing Then
-            ' Requests all security information so the whole descriptor is displayed.
+            ' Requests all security information so the whole descriptor is displayed, in its
+            ' one-line SDDL form.
             Dim sd As Global.System.Security.AccessControl.RawSecurityDescriptor = currentNode.Key.GetSecurityDescriptor(Security.SecurityInformation.All)
-            MessageBox.Show(sd.ToString())
+            MessageBox.Show(sd.GetSddlForm(Global.System.Security.AccessControl.AccessControlSections.All))
         End If
 
     End Sub

@@ -19,6 +19,11 @@ Friend Module Ui
         Public Fill As Action(Of Form)
     End Class
 
+    ''' <summary>
+    ''' The timer of the latest Answer; a new Answer ends it, so no reply outlives its test.
+    ''' </summary>
+    Private answering As Timer
+
     Friend Function Press(ByVal button As String, Optional ByVal fill As Action(Of Form) = Nothing) As Reply
         Return New Reply With {.Button = button, .Fill = fill}
     End Function
@@ -29,7 +34,9 @@ Friend Module Ui
     Friend Sub Answer(ByVal ParamArray replies As Reply())
         Dim pending As New Queue(Of Reply)(replies)
         Dim last As Form = Nothing
+        If answering IsNot Nothing Then answering.Dispose()
         Dim timer As New Timer With {.Interval = 50}
+        answering = timer
 
         AddHandler timer.Tick,
             Sub()
@@ -71,6 +78,13 @@ Friend Module Ui
         Controls(node.TreeView).OfType(Of TextBox)().First().Text = text
         node.EndEdit(False)
     End Sub
+
+    ''' <summary>
+    ''' Types a file name into an open or save dialog and clicks its button.
+    ''' </summary>
+    Friend Function PickFile(ByVal button As String, ByVal fileName As String) As Reply
+        Return Press(button, Sub(f) Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName)
+    End Function
 
     Friend Function Open() As frmMain
         Dim form As New frmMain()
