@@ -780,6 +780,7 @@ Public Class frmMain
         End If
 
         filterWindow = New Filter()
+        filterWindow.Show()
 
     End Sub
 
@@ -890,6 +891,26 @@ Public Class frmMain
 
     Private findThread As Global.System.Threading.Thread
     Private ReadOnly UPDATE_INTERVAL As TimeSpan
+
+    ''' <summary>
+    ''' Searches from the selected key on findThread, with the options chosen in the Find dialog.
+    ''' A cancelled dialog starts no search.
+    ''' </summary>
+    Private Sub mnuEditFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditFind.Click
+        Dim node As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
+
+        If node IsNot Nothing Then
+            Dim result As frmFind.FindDialogResult? = frmFind.ShowForm(Me)
+
+            If result.HasValue Then
+                tsFind.Enabled = True
+                findThread = New Global.System.Threading.Thread(AddressOf Find) With {.IsBackground = True}
+                findThread.Start(New FindArgument(node.Key, result.Value))
+            End If
+        End If
+
+    End Sub
+
     Private Sub tsbStopFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbStopFind.Click
 
         ' Aborting the search thread ends the search mid-walk. The label is reset and the find bar

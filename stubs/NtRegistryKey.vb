@@ -533,32 +533,34 @@ Namespace System.WindowsNT.Registry
         End Function
 
         ''' <summary>
-        ''' Searches the key: its own values and the names of its subkeys, then with ChildrenFirst
-        ''' each subkey's whole subtree in turn, or with LevelByLevel one level after the other.
-        ''' Subkeys are opened with the given attributes, so links are followed unless OpenLink.
+        ''' Searches the key's values and the names of its subkeys; with ChildrenFirst each subkey's
+        ''' values and subtree follow its name, depth first, and with LevelByLevel one level is
+        ''' searched after the other. Subkeys are opened with the given attributes, so links are
+        ''' followed unless OpenLink.
         ''' </summary>
         Public Iterator Function GetMatches(ByVal keys As Boolean, ByVal valueNames As Boolean, ByVal valueData As Boolean, ByVal pattern As Regex, ByVal recursion As RecursionOptions, ByVal attributes As AllowedObjectAttributes) As IEnumerable(Of MatchResult)
-            Dim pending As New List(Of KeyNode)
+            Dim start As KeyNode
             SyncLock Sync
-                pending.Add(Node())
+                start = Node()
             End SyncLock
+            Dim pending As New List(Of KeyNode) From {start}
 
             Do While pending.Count > 0
+                Dim node As KeyNode = pending(0)
                 Dim children As New List(Of KeyNode)
                 Dim matches As New List(Of MatchResult)
+                pending.RemoveAt(0)
 
                 SyncLock Sync
-                    Dim node As KeyNode = pending(0)
-                    pending.RemoveAt(0)
+                    If node IsNot start AndAlso keys AndAlso Not node.Deleted AndAlso pattern.IsMatch(node.Name) Then matches.Add(New MatchResult(MatchType.Key, node.FullPath(), Nothing))
 
-                    If Not node.Deleted Then
+                    If Not node.Deleted AndAlso (node Is start OrElse recursion <> RecursionOptions.NoRecursion) Then
                         For Each pair As KeyValuePair(Of String, StoredValue) In node.Values
                             If valueNames AndAlso pattern.IsMatch(pair.Key) Then matches.Add(New MatchResult(MatchType.Value, node.FullPath(), pair.Key))
                             If valueData AndAlso pattern.IsMatch(RegistryValueData.Parse(pair.Value.Type, pair.Value.Data).ToString()) Then matches.Add(New MatchResult(MatchType.Data, node.FullPath(), pair.Key))
                         Next
-                        For Each child As KeyNode In node.SubKeys.Values
-                            If keys AndAlso pattern.IsMatch(child.Name) Then matches.Add(New MatchResult(MatchType.Key, child.FullPath(), Nothing))
-                            child = Resolve(node, child.Name, (attributes And AllowedObjectAttributes.OpenLink) <> 0)
+                        For Each name As String In node.SubKeys.Keys
+                            Dim child As KeyNode = Resolve(node, name, (attributes And AllowedObjectAttributes.OpenLink) <> 0)
                             If child IsNot Nothing Then children.Add(child)
                         Next
                     End If
@@ -568,10 +570,10 @@ Namespace System.WindowsNT.Registry
                     Yield match
                 Next
 
-                If recursion = RecursionOptions.ChildrenFirst Then
-                    pending.InsertRange(0, children)
-                ElseIf recursion = RecursionOptions.LevelByLevel Then
+                If recursion = RecursionOptions.LevelByLevel Then
                     pending.AddRange(children)
+                Else
+                    pending.InsertRange(0, children)
                 End If
             Loop
         End Function
