@@ -126,4 +126,20 @@ Public Class KeyTests
         Assert.NotNull(node.Nodes("later"))
         Assert.Equal({"v|SZ|4|x"}, Ui.Items(form.lvValues))
     End Sub
+
+    <Fact>
+    Public Sub WaitForNameChangeReportsTheNextChangeBelowTheKey()
+        Dim shown As String = Nothing
+        Ui.Reveal(form, path)
+        Dim change As New Threading.Thread(Sub()
+                                               Threading.Thread.Sleep(500)
+                                               Ui.MakeKey(path, "later")
+                                           End Sub)
+        change.Start()
+
+        Ui.Answer(Ui.Press("OK", Sub(f) shown = Ui.Message(f)))
+        Ui.Run(form, "tsmiWaitForNameChange_Click", form.tsmiWaitForNameChange, EventArgs.Empty)
+
+        Assert.Equal("Changed: Name in " & path, shown)
+    End Sub
 End Class
