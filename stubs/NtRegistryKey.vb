@@ -555,9 +555,10 @@ Namespace System.WindowsNT.Registry
                     If node IsNot start AndAlso keys AndAlso Not node.Deleted AndAlso pattern.IsMatch(node.Name) Then matches.Add(New MatchResult(MatchType.Key, node.FullPath(), Nothing))
 
                     If Not node.Deleted AndAlso (node Is start OrElse recursion <> RecursionOptions.NoRecursion) Then
+                        Dim keyPath As String = node.FullPath()
                         For Each pair As KeyValuePair(Of String, StoredValue) In node.Values
-                            If valueNames AndAlso pattern.IsMatch(pair.Key) Then matches.Add(New MatchResult(MatchType.Value, node.FullPath(), pair.Key))
-                            If valueData AndAlso pattern.IsMatch(RegistryValueData.Parse(pair.Value.Type, pair.Value.Data).ToString()) Then matches.Add(New MatchResult(MatchType.Data, node.FullPath(), pair.Key))
+                            If valueNames AndAlso pattern.IsMatch(pair.Key) Then matches.Add(New MatchResult(MatchType.Value, keyPath, pair.Key))
+                            If valueData AndAlso pattern.IsMatch(RegistryValueData.Parse(pair.Value.Type, pair.Value.Data).ToString()) Then matches.Add(New MatchResult(MatchType.Data, keyPath, pair.Key))
                         Next
                         For Each name As String In node.SubKeys.Keys
                             Dim child As KeyNode = Resolve(node, name, (attributes And AllowedObjectAttributes.OpenLink) <> 0)

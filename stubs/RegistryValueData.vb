@@ -20,7 +20,17 @@ Namespace System.WindowsNT.Registry
     End Enum
 
     Public MustInherit Class RegistryValueData
-        Public MustOverride ReadOnly Property Type() As RegValueType
+        Private ReadOnly _type As RegValueType
+
+        Protected Sub New(ByVal type As RegValueType)
+            _type = type
+        End Sub
+
+        Public ReadOnly Property Type() As RegValueType
+            Get
+                Return _type
+            End Get
+        End Property
 
         Friend MustOverride Function ToBytes() As Byte()
 
@@ -96,7 +106,8 @@ Namespace System.WindowsNT.Registry
         Private ReadOnly _value As String
         Private ReadOnly _nullCount As Integer
 
-        Protected Sub New(ByVal value As String, ByVal nullCount As Integer)
+        Protected Sub New(ByVal value As String, ByVal nullCount As Integer, ByVal type As RegValueType)
+            MyBase.New(type)
             _value = value
             _nullCount = nullCount
         End Sub
@@ -114,28 +125,16 @@ Namespace System.WindowsNT.Registry
         Inherits StringValueData
 
         Public Sub New(ByVal value As String)
-            MyBase.New(value, 1)
+            MyBase.New(value, 1, RegValueType.SZ)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.SZ
-            End Get
-        End Property
     End Class
 
     Public Class ExpandSZ
         Inherits StringValueData
 
         Public Sub New(ByVal value As String)
-            MyBase.New(value, 1)
+            MyBase.New(value, 1, RegValueType.ExpandSZ)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.ExpandSZ
-            End Get
-        End Property
     End Class
 
     ''' <summary>
@@ -145,14 +144,8 @@ Namespace System.WindowsNT.Registry
         Inherits StringValueData
 
         Public Sub New(ByVal value As String)
-            MyBase.New(value, 2)
+            MyBase.New(value, 2, RegValueType.MultiSZ)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.MultiSZ
-            End Get
-        End Property
     End Class
 
     ''' <summary>
@@ -163,7 +156,8 @@ Namespace System.WindowsNT.Registry
 
         Private ReadOnly _value As Byte()
 
-        Protected Sub New(ByVal value As Byte())
+        Protected Sub New(ByVal value As Byte(), ByVal type As RegValueType)
+            MyBase.New(type)
             _value = value
         End Sub
 
@@ -180,14 +174,8 @@ Namespace System.WindowsNT.Registry
         Inherits ByteValueData
 
         Public Sub New(ByVal value As Byte())
-            MyBase.New(value)
+            MyBase.New(value, RegValueType.Binary)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.Binary
-            End Get
-        End Property
     End Class
 
     ''' <summary>
@@ -197,60 +185,36 @@ Namespace System.WindowsNT.Registry
         Inherits ByteValueData
 
         Public Sub New(ByVal value As Byte())
-            MyBase.New(value)
+            MyBase.New(value, RegValueType.Link)
         End Sub
 
         Public Sub New(ByVal value As String)
-            MyBase.New(Encoding.Unicode.GetBytes(value))
+            MyBase.New(Encoding.Unicode.GetBytes(value), RegValueType.Link)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.Link
-            End Get
-        End Property
     End Class
 
     Public Class FullResourceDescriptor
         Inherits ByteValueData
 
         Public Sub New(ByVal value As Byte())
-            MyBase.New(value)
+            MyBase.New(value, RegValueType.FullResourceDescriptor)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.FullResourceDescriptor
-            End Get
-        End Property
     End Class
 
     Public Class ResourceList
         Inherits ByteValueData
 
         Public Sub New(ByVal value As Byte())
-            MyBase.New(value)
+            MyBase.New(value, RegValueType.ResourceList)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.ResourceList
-            End Get
-        End Property
     End Class
 
     Public Class ResourceRequirementList
         Inherits ByteValueData
 
         Public Sub New(ByVal value As Byte())
-            MyBase.New(value)
+            MyBase.New(value, RegValueType.ResourceRequirementList)
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.ResourceRequirementList
-            End Get
-        End Property
     End Class
 
     Public Class DWordLittleEndian
@@ -259,14 +223,9 @@ Namespace System.WindowsNT.Registry
         Private ReadOnly _value As Integer
 
         Public Sub New(ByVal value As Integer)
+            MyBase.New(RegValueType.DWord)
             _value = value
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.DWord
-            End Get
-        End Property
 
         Friend Overrides Function ToBytes() As Byte()
             Return BitConverter.GetBytes(_value)
@@ -283,14 +242,9 @@ Namespace System.WindowsNT.Registry
         Private ReadOnly _value As BigEndianInt
 
         Public Sub New(ByVal value As BigEndianInt)
+            MyBase.New(RegValueType.DWordBigEndian)
             _value = value
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.DWordBigEndian
-            End Get
-        End Property
 
         Friend Overrides Function ToBytes() As Byte()
             Dim bytes As Byte() = BitConverter.GetBytes(_value.Value)
@@ -309,14 +263,9 @@ Namespace System.WindowsNT.Registry
         Private ReadOnly _value As Long
 
         Public Sub New(ByVal value As Long)
+            MyBase.New(RegValueType.QWordLittleEndian)
             _value = value
         End Sub
-
-        Public Overrides ReadOnly Property Type() As RegValueType
-            Get
-                Return RegValueType.QWordLittleEndian
-            End Get
-        End Property
 
         Friend Overrides Function ToBytes() As Byte()
             Return BitConverter.GetBytes(_value)
