@@ -87,8 +87,9 @@ Public Class frmEditValue
             Case rbMultiSZ.Checked
                 ' Each line break typed in the box becomes a null separator, so "a" CRLF "b" turns
                 ' into "a", null, "b". The replacement acts on the raw text before unescaping, and
-                ' a lone CR or LF is left as it is.
-                Dim value As String = txtMain.Text.Replace(vbCrLf, Microsoft.VisualBasic.ControlChars.NullChar)
+                ' a lone LF (the line break that Mono's box types) counts as one too; a lone CR is
+                ' left as it is.
+                Dim value As String = txtMain.Text.Replace(vbCrLf, vbLf).Replace(vbLf, Microsoft.VisualBasic.ControlChars.NullChar)
                 Me.Input = New MultiSZ(System.Text.CStrings.CUnescape(value))
                 Me.Close()
 

@@ -98,6 +98,7 @@ Public Class ValueTests
     Public Sub DoubleClickEditsTheValueAndStoresTheTypedData()
         key.Values("d") = New DWordLittleEndian(1)
         key.Values("s") = New SZ("tab" & vbTab)
+        key.Values("m") = New MultiSZ("")
         Ui.Reveal(form, keyPath)
         Dim shown As String = Nothing
 
@@ -111,11 +112,17 @@ Public Class ValueTests
         Item("d").Selected = True
         Ui.Answer(Ui.Press("OK", Sub(f) Ui.Type(f, "255")))
         Ui.Run(form.lvValues, "OnDoubleClick", EventArgs.Empty)
+        Item("d").Selected = False
+        Item("m").Selected = True
+        Ui.Answer(Ui.Press("OK", Sub(f) Ui.Type(f, "one" & vbLf & "two")))
+        Ui.Run(form.lvValues, "OnDoubleClick", EventArgs.Empty)
 
         Assert.Equal(RegValueType.SZ & " tab\t", shown)
         Assert.Equal("line" & vbLf & "next", key.Values("s").ToString())
         Assert.Equal("255", key.Values("d").ToString())
         Assert.Contains("d|DWord|4|255", Ui.Items(form.lvValues))
+        Assert.Equal("one" & vbNullChar & "two", key.Values("m").ToString())
+        Assert.Contains("m|MultiSZ|18|one\0two", Ui.Items(form.lvValues))
     End Sub
 
     <Theory>
