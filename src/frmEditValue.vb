@@ -81,8 +81,12 @@ Public Class frmEditValue
                 End Try
 
             Case rbExpandSZ.Checked
-                Me.Input = New ExpandSZ(System.Text.CStrings.CUnescape(txtMain.Text))
-                Me.Close()
+                Try
+                    Me.Input = New ExpandSZ(System.Text.CStrings.CUnescape(txtMain.Text))
+                    Me.Close()
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "String Escaping Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
             Case rbMultiSZ.Checked
                 ' Each line break typed in the box becomes a null separator, so "a" CRLF "b" turns
@@ -90,8 +94,12 @@ Public Class frmEditValue
                 ' a lone LF (the line break that Mono's box types) counts as one too; a lone CR is
                 ' left as it is.
                 Dim value As String = txtMain.Text.Replace(vbCrLf, vbLf).Replace(vbLf, Microsoft.VisualBasic.ControlChars.NullChar)
-                Me.Input = New MultiSZ(System.Text.CStrings.CUnescape(value))
-                Me.Close()
+                Try
+                    Me.Input = New MultiSZ(System.Text.CStrings.CUnescape(value))
+                    Me.Close()
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "String Escaping Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
             Case rbQWord.Checked
                 Try

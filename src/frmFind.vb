@@ -29,33 +29,35 @@ Public Class frmFind
     End Sub
 
     Shared Public Function ShowForm(Optional owner As IWin32Window = Nothing, Optional title As String = Nothing) As FindDialogResult?
-        Dim dlg As New frmFind
-        With dlg
-            If title IsNot Nothing Then
-                .Text = title
-            End If
-        End With
-        Call dlg.ShowDialog(owner)
-        ' The outcome rests on _regex, not on DialogResult: Cancel, Escape or closing the window
-        ' leave it Nothing, giving an empty result.
-        If dlg._regex Is Nothing Then
-            Return New FindDialogResult?
-        Else
-            Dim opts As NtRegistryKey.RecursionOptions
-            If dlg.rbChildrenFirst.Checked Then
-                opts = NtRegistryKey.RecursionOptions.ChildrenFirst
-            ElseIf dlg.rbLevelByLevel.Checked Then
-                opts = NtRegistryKey.RecursionOptions.LevelByLevel
+        ' A dialog shown modally is not disposed when it closes, so Using disposes it.
+        Using dlg As New frmFind
+            With dlg
+                If title IsNot Nothing Then
+                    .Text = title
+                End If
+            End With
+            Call dlg.ShowDialog(owner)
+            ' The outcome rests on _regex, not on DialogResult: Cancel, Escape or closing the window
+            ' leave it Nothing, giving an empty result.
+            If dlg._regex Is Nothing Then
+                Return New FindDialogResult?
             Else
-                opts = NtRegistryKey.RecursionOptions.NoRecursion
+                Dim opts As NtRegistryKey.RecursionOptions
+                If dlg.rbChildrenFirst.Checked Then
+                    opts = NtRegistryKey.RecursionOptions.ChildrenFirst
+                ElseIf dlg.rbLevelByLevel.Checked Then
+                    opts = NtRegistryKey.RecursionOptions.LevelByLevel
+                Else
+                    opts = NtRegistryKey.RecursionOptions.NoRecursion
+                End If
+                Dim result = New FindDialogResult(dlg._regex, _
+                                    dlg.chkKeys.Checked, _
+                                    dlg.chkValueNames.Checked, _
+                                    dlg.chkValueData.Checked, _
+                                    opts)
+                Return New FindDialogResult?(result)
             End If
-            Dim result = New FindDialogResult(dlg._regex, _
-                                dlg.chkKeys.Checked, _
-                                dlg.chkValueNames.Checked, _
-                                dlg.chkValueData.Checked, _
-                                opts)
-            Return New FindDialogResult?(result)
-        End If
+        End Using
     End Function
 
     Private _regex As Regex

@@ -130,6 +130,8 @@ Public Class frmMain
         ' nothing here recurses.
         If (Not node.IsPopulated OrElse force) And maxDepth > 0 Then
             Try
+                ' The old child nodes' keys are closed before the nodes are dropped.
+                NtRegistryKeyTreeNode.DisposeAll(node, disposeSelf:=False)
                 node.Nodes.Clear()
 
                 Dim newNtRegistryKeyTreeNodes As New List(Of NtRegistryKeyTreeNode)
@@ -467,7 +469,9 @@ Public Class frmMain
     Private Sub lvValues_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lvValues.AfterLabelEdit
         Dim node As NtRegistryKeyTreeNode = TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode)
 
-        If node IsNot Nothing AndAlso e.Label IsNot Nothing Then
+        ' A name that differs only in case names the same value, so it counts as unchanged and
+        ' the edit is cancelled; writing and then removing it would lose the value.
+        If node IsNot Nothing AndAlso e.Label IsNot Nothing AndAlso Not e.Label.Equals(lvValues.Items.Item(e.Item).Name, StringComparison.CurrentCultureIgnoreCase) Then
             Try
                 If (Not node.Key.Values.Contains(e.Label)) OrElse MessageBox.Show("This value name already exists. Are you sure you want to overwrite it?", "Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Error, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                     ' The data is written under the new name before the old name is removed. If
@@ -741,7 +745,7 @@ Public Class frmMain
             Else
                 ' Only a top-level node has no parent key node, and such a node cannot be unloaded
                 ' through its parent.
-                Debugger.Break()
+                MessageBox.Show("A top-level key cannot be unloaded.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         End If
@@ -862,7 +866,8 @@ Public Class frmMain
                             node.Key.Restore(hFile, KeyRestoreOptions.NoOptions)
                         End Using
                         PopulateValues(node)
-                        PopulateChildKeyNodes(node)
+                        ' Forced, so subkeys that the restore replaced are dropped from the tree.
+                        PopulateChildKeyNodes(node, force:=True)
                     Catch ex As Exception
                         OnError(ex)
                         MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -968,11 +973,12 @@ Public Class frmMain
             For Each result As NtRegistryKey.MatchResult In findArg.Key.GetMatches(findArg.Result.SearchKeys, findArg.Result.SearchValues, findArg.Result.SearchData, findArg.Result.SearchPattern, findArg.Result.Recursion, AllowedObjectAttributes.OpenLink)
                 taskCurrent = DateTime.Now
 
-                ' Element 0 is the root node's name. Each later element is one level down, and
-                ' each level is populated through Invoke before its child is looked up.
+                ' Element 0 is the root node's name. Each later element is one level down. The
+                ' tree belongs to the UI thread, so each level is populated and its child looked
+                ' up through Invoke.
                 Dim ances As String() = Path.GetAncestory(result.KeyPath)
 
-                Dim node As NtRegistryKeyTreeNode = CType(treeViewKeys.Nodes.Item(ances(0)), NtRegistryKeyTreeNode)
+                Dim node As NtRegistryKeyTreeNode = CType(treeViewKeys.Invoke(Function() treeViewKeys.Nodes.Item(ances(0))), NtRegistryKeyTreeNode)
 
                 For i As Integer = 1 To ances.Length - 1
                     If node Is Nothing Then
@@ -981,7 +987,8 @@ Public Class frmMain
                         treeViewKeys.Invoke(Sub() PopulateChildKeyNodes(node))
                         ' Becomes Nothing when a path segment has no node, and the walk stops
                         ' there.
-                        node = TryCast(node.Nodes.Item(ances(i)), NtRegistryKeyTreeNode)
+                        Dim name As String = ances(i)
+                        node = TryCast(treeViewKeys.Invoke(Function() node.Nodes.Item(name)), NtRegistryKeyTreeNode)
 
                     End If
                 Next
@@ -995,7 +1002,7 @@ Public Class frmMain
                 If taskCurrent - last >= UPDATE_INTERVAL Then
                     Me.Invoke(Sub() SetMatchText(result))
 
-                    If node IsNot Nothing Then lvMatches.Invoke(Sub() lvMatches.Items.AddRange(results.ToArray()))
+                    lvMatches.Invoke(Sub() lvMatches.Items.AddRange(results.ToArray()))
 
                     results.Clear()
                     System.Windows.Forms.Application.DoEvents()
@@ -1054,7 +1061,8 @@ Public Class frmMain
             If item IsNot Nothing AndAlso .SelectedItems.Contains(item) Then
                 Dim tag As FindTag(Of String) = TryCast(item.Tag, FindTag(Of String))
 
-                If tag IsNot Nothing Then
+                ' A match whose key has no node in the tree has nothing to select.
+                If tag IsNot Nothing AndAlso tag.Node IsNot Nothing Then
                     ' Selecting the node raises AfterSelect, which refills lvValues. The value
                     ' lookup below depends on that refill happening first.
                     treeViewKeys.SelectedNode = tag.Node
@@ -1089,13 +1097,15 @@ Public Class frmMain
                 Dim index As Integer
 
                 ' Only nodes already loaded into the tree are matched, because nothing is
-                ' populated here. A segment not found is skipped and the walk continues from the
-                ' same node.
+                ' populated here. A segment not found ends the walk, so its nearest loaded ancestor
+                ' is selected rather than another key.
                 For i As Integer = 1 To ances.Length - 1
                     index = node.Nodes.IndexOfKey(ances(i))
 
                     If index >= 0 Then
                         node = node.Nodes.Item(index)
+                    Else
+                        Exit For
                     End If
                 Next
 
@@ -1152,7 +1162,8 @@ Public Class frmMain
         ''' recursive calls use the default of True. The non-key placeholder nodes are skipped.
         ''' </summary>
         Public Shared Sub DisposeAll(ByVal node As TreeNode, Optional ByVal disposeSelf As Boolean = True)
-            For Each child As TreeNode In node.Nodes
+            ' A copy is walked, because a disposed child's node removes itself from node.Nodes.
+            For Each child As TreeNode In node.Nodes.Cast(Of TreeNode)().ToArray()
                 DisposeAll(child)
             Next
 

@@ -96,6 +96,22 @@ Public Class FindTests
     End Sub
 
     <Fact>
+    Public Sub AMatchWithNoNodeInTheTreeIsListedAndItsDoubleClickSelectsNothing()
+        Ui.Reveal(form, keyPath & "\alpha")
+        Ui.MakeKey(keyPath, "alphaLate")
+        Dim root As TreeNode = Ui.Reveal(form, keyPath)
+        GetType(frmMain).GetField("UPDATE_INTERVAL", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(form, TimeSpan.Zero)
+
+        Assert.Contains("|" & keyPath & "\alphaLate", Find("alphaLate"))
+        Dim match As ListViewItem = form.lvMatches.Items(0)
+        match.Selected = True
+        match.Focused = True
+        Ui.Run(form.lvMatches, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+
+        Assert.Same(root, form.treeViewKeys.SelectedNode)
+    End Sub
+
+    <Fact>
     Public Sub GoToSelectsTheLoadedNodeOnAPathOrSaysItIsNotFound()
         Ui.Reveal(form, keyPath & "\alpha")
         form.treeViewKeys.SelectedNode = form.treeViewKeys.Nodes(0)

@@ -60,10 +60,11 @@ Public Class HiveTests
 
     <Fact>
     Public Sub SaveThenRestoreCopiesValuesAndNonVolatileSubkeys()
+        Ui.MakeKey(keyPath, "old")
         Ui.Reveal(form, MakeSample())
         Ui.Answer(Ui.PickFile("Save", file))
         form.tsmiKeySave.PerformClick()
-        Ui.Reveal(form, keyPath)
+        Ui.Reveal(form, keyPath).Expand()
 
         Ui.Answer(Ui.PickFile("Open", file))
         form.tsmiKeyRestore.PerformClick()
@@ -71,6 +72,7 @@ Public Class HiveTests
         Assert.Equal({"v|DWord|4|7"}, Ui.Items(form.lvValues))
         Assert.Equal({"kept"}, key.SubKeys.GetNameEnumerator())
         Assert.NotNull(form.treeViewKeys.SelectedNode.Nodes("kept"))
+        Assert.Null(form.treeViewKeys.SelectedNode.Nodes("old"))
     End Sub
 
     <Fact>
@@ -144,6 +146,9 @@ Public Class HiveTests
 
         Assert.Equal("""plain"" is not a loaded hive.", Message(form.tsmiKeyUnload, "OK", Ui.Press("Yes")))
         Assert.True(key.SubKeys.Exists("plain"))
+
+        form.treeViewKeys.SelectedNode = form.treeViewKeys.Nodes(0)
+        Assert.Equal("A top-level key cannot be unloaded.", Message(form.tsmiKeyUnload, "OK", Ui.Press("Yes")))
     End Sub
 
     <Fact>

@@ -92,6 +92,12 @@ Public Class ValueTests
         Ui.Run(form.lvValues, "OnAfterLabelEdit", New LabelEditEventArgs(Item("b").Index, "c"))
         Assert.Equal({"c"}, key.Values.GetNames(True))
         Assert.Equal("second", key.Values("c").ToString())
+
+        Ui.Answer(Ui.Press("Yes"))
+        Dim sameName As New LabelEditEventArgs(Item("c").Index, "C")
+        Ui.Run(form.lvValues, "OnAfterLabelEdit", sameName)
+        Assert.True(sameName.CancelEdit)
+        Assert.Equal("second", key.Values("c").ToString())
     End Sub
 
     <Fact>
@@ -132,6 +138,8 @@ Public Class ValueTests
     <InlineData(RegValueType.DWordBigEndian, True, "-1", "An invalid value has been specified.", Nothing)>
     <InlineData(RegValueType.QWordLittleEndian, False, "9223372036854775808", "The specified value was not in the allowed range of -9223372036854775808 to 9223372036854775807.", Nothing)>
     <InlineData(RegValueType.SZ, False, "bad\q", """\q"" is not a valid escape sequence.", Nothing)>
+    <InlineData(RegValueType.ExpandSZ, False, "bad\q", """\q"" is not a valid escape sequence.", Nothing)>
+    <InlineData(RegValueType.MultiSZ, False, "bad\q", """\q"" is not a valid escape sequence.", Nothing)>
     <InlineData(RegValueType.None, False, "1", "No type was selected.", Nothing)>
     Public Sub TheEditDialogKeepsBadInputOpenWithItsError(ByVal type As RegValueType, ByVal hexadecimal As Boolean, ByVal text As String, ByVal expectedError As String, ByVal expectedData As String)
         Dim shownError As String = Nothing
