@@ -2,8 +2,8 @@ Imports System.Text.RegularExpressions
 Imports System.WindowsNT.Registry
 
 ''' <summary>
-''' Jobs 23-25: Find with its search thread, Stop Find and the matches list, Go To and the Filter
-''' window, and the rules of the search and the Find dialog.
+''' Find with its search thread, Stop Find and the matches list, Go To and the Filter window,
+''' and the rules of the search and the Find dialog.
 ''' </summary>
 Public Class FindTests
     Implements IDisposable

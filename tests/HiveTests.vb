@@ -2,8 +2,8 @@ Imports System.WindowsNT
 Imports System.WindowsNT.Registry
 
 ''' <summary>
-''' Jobs 12-22: save, restore, load, unload, flush, lock, compress, compact, security and
-''' symbolic links, through the key menu.
+''' Save, restore, load, unload, flush, lock, compress, compact, security and symbolic links,
+''' through the key menu.
 ''' </summary>
 Public Class HiveTests
     Implements IDisposable

@@ -2,7 +2,7 @@ Imports System.WindowsNT
 Imports System.WindowsNT.Registry
 
 ''' <summary>
-''' Jobs 1-7: start, browse, and the key menu's new, rename, delete and refresh.
+''' Start, browse, and the key menu's new, rename, delete and refresh.
 ''' </summary>
 Public Class KeyTests
     Implements IDisposable

@@ -3,8 +3,8 @@ Imports System.WindowsNT.IO
 Imports System.WindowsNT.Registry
 
 ''' <summary>
-''' Jobs 3 and 8-11: the values list, new, rename, edit and delete values, and the rules of
-''' parsing, sizes, escaping and the Edit Value dialog's input.
+''' The values list, new, rename, edit and delete values, and the rules of parsing, sizes,
+''' escaping and the Edit Value dialog's input.
 ''' </summary>
 Public Class ValueTests
     Implements IDisposable
