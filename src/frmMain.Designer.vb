@@ -50,7 +50,7 @@ Partial Class frmMain
         Me.tsmiKeyUnload = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmiWaitForNameChange = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmiValueDelete = New System.Windows.Forms.ToolStripMenuItem()
-        Me.cmsValueNew = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmiValueNew = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmiValueNewBinary = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmiValueNewDWord = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmiValueNewDWordLittleEndian = New System.Windows.Forms.ToolStripMenuItem()
@@ -241,7 +241,7 @@ Partial Class frmMain
         '
         'cmsValue
         '
-        cmsValue.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiValueDelete, Me.cmsValueNew})
+        cmsValue.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiValueDelete, Me.tsmiValueNew})
         cmsValue.Name = "cmsValue"
         cmsValue.ShowImageMargin = False
         cmsValue.Size = New System.Drawing.Size(83, 48)
@@ -252,12 +252,12 @@ Partial Class frmMain
         Me.tsmiValueDelete.Size = New System.Drawing.Size(82, 22)
         Me.tsmiValueDelete.Text = "&Delete"
         '
-        'cmsValueNew
+        'tsmiValueNew
         '
-        Me.cmsValueNew.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiValueNewBinary, Me.tsmiValueNewDWord, Me.tsmiValueNewDWordLittleEndian, Me.tsmiValueNewDWordBigEndian, Me.tsmiValueNewFullResourceDescriptor, Me.tsmiValueNewLink, Me.tsmiValueNewQWord, Me.tsmiValueNewQWordLittleEndian, Me.tsmiValueNewResourceList, Me.tsmiValueNewResourceRequirementList, Me.tsmiValueNewStringExpandSZ, Me.tsmiValueNewStringMultiSZ, Me.tsmiValueNewStringSZ})
-        Me.cmsValueNew.Name = "cmsValueNew"
-        Me.cmsValueNew.Size = New System.Drawing.Size(82, 22)
-        Me.cmsValueNew.Text = "&New"
+        Me.tsmiValueNew.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiValueNewBinary, Me.tsmiValueNewDWord, Me.tsmiValueNewDWordLittleEndian, Me.tsmiValueNewDWordBigEndian, Me.tsmiValueNewFullResourceDescriptor, Me.tsmiValueNewLink, Me.tsmiValueNewQWord, Me.tsmiValueNewQWordLittleEndian, Me.tsmiValueNewResourceList, Me.tsmiValueNewResourceRequirementList, Me.tsmiValueNewStringExpandSZ, Me.tsmiValueNewStringMultiSZ, Me.tsmiValueNewStringSZ})
+        Me.tsmiValueNew.Name = "tsmiValueNew"
+        Me.tsmiValueNew.Size = New System.Drawing.Size(82, 22)
+        Me.tsmiValueNew.Text = "&New"
         '
         'tsmiValueNewBinary
         '
@@ -602,7 +602,7 @@ Partial Class frmMain
     Friend WithEvents tsmiKeyLock As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiKeyCompress As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiKeyCompact As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents cmsValueNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiValueNew As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiValueNewStringSZ As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiValueNewDWordLittleEndian As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiValueNewQWordLittleEndian As System.Windows.Forms.ToolStripMenuItem

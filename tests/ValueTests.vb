@@ -60,7 +60,7 @@ Public Class ValueTests
     Public Sub EachNewValueItemMakesTheNextNumberedValueOfItsType()
         Ui.Reveal(form, keyPath)
 
-        For Each menuItem As ToolStripItem In form.cmsValueNew.DropDownItems
+        For Each menuItem As ToolStripItem In form.tsmiValueNew.DropDownItems
             menuItem.PerformClick()
         Next
 
