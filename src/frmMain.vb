@@ -563,7 +563,7 @@ Public Class frmMain
     End Sub
 
     Private Sub tsmiValueNewDWordBigEndian_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiValueNewDWordBigEndian.Click
-        CreateNewValue(TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode), New DWordBigEndian(CType(0, BigEndianInt)))
+        CreateNewValue(TryCast(treeViewKeys.SelectedNode, NtRegistryKeyTreeNode), New DWordBigEndian(0I))
 
     End Sub
 
