@@ -181,7 +181,7 @@ Public Class HiveTests
         Dim link As String = keyPath & "\New Key #1"
 
         Assert.Equal("New Key #1", form.treeViewKeys.SelectedNode.Text)
-        Assert.Equal(target, NtRegistryKey.OpenKey(link, KeyAccessMask.MaximumAllowed, AllowedObjectAttributes.CaseInsensitive).FullPath)
+        Assert.Equal(target, Ui.OpenKey(link).FullPath)
         Assert.Equal(link, NtRegistryKey.OpenKey(link, KeyAccessMask.MaximumAllowed, AllowedObjectAttributes.OpenLink).FullPath)
     End Sub
 
